@@ -12,9 +12,7 @@ namespace text2html
         // A missing argument throws IndexOutOfRangeException, so running with no arguments also
         // lands in the handler and prints usage.
         string MyMessage = File.ReadAllText(args[0]);
-        // Only Environment.NewLine is replaced, so on Windows lone "\n" line breaks stay
-        // unconverted.
-        string MyMessage2 = MyMessage.Replace(Environment.NewLine, "</br>");
+        string MyMessage2 = MyMessage.Replace("\r\n", "\n").Replace("\n", "</br>");
         File.WriteAllText(args[0] +".html", MyMessage2);
       }
       catch(Exception) // global except handler

@@ -91,9 +91,9 @@ Public Class ScriptEngineTests
 
     <Fact>
     Public Sub StartRunsAProgram()
-        Dim folder As String = NewFolder()
+        NewFolder()
         ScriptEngine.Parse("start(""touch"",""started.txt"")")
-        Assert.True(WaitFor(Function() File.Exists(Path.Combine(folder, "started.txt"))))
+        Assert.True(WaitFor(Function() File.Exists("started.txt")))
     End Sub
 
     ' Needs ALSA_CONFIG_PATH set to stubs/asound.conf: the device writes what is played to asound.raw.

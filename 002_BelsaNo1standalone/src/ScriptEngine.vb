@@ -94,7 +94,7 @@ Public Class ScriptEngine
             If code.StartsWith("start(") Then
                 Dim vars() As String = code.Split(""""c)
                 Try
-                    Process.Start(vars(1), vars(3))
+                    Process.Start(vars(1), If(vars.Length > 3, vars(3), ""))
                 Catch ex As Exception
 
                 End Try
@@ -132,7 +132,7 @@ Public Class ScriptEngine
                 Parse(line)
             Next
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 End Class

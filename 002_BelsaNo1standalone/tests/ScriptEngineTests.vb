@@ -30,6 +30,7 @@ Public Class ScriptEngineTests
         Assert.Equal("two", File.ReadAllText("out.txt"))
         Assert.False(File.Exists("comment.txt"))
         Assert.Equal(lines, File.ReadAllLines("scriptOutput.script"))
+        Assert.Throws(Of FileNotFoundException)(Sub() ScriptEngine.ParseFile("missing.txt"))
     End Sub
 
     <Fact>
@@ -94,6 +95,10 @@ Public Class ScriptEngineTests
         NewFolder()
         ScriptEngine.Parse("start(""touch"",""started.txt"")")
         Assert.True(WaitFor(Function() File.Exists("started.txt")))
+        File.WriteAllText("run.sh", "#!/bin/sh" & vbLf & "touch alone.txt" & vbLf)
+        Process.Start("chmod", "+x run.sh").WaitForExit()
+        ScriptEngine.Parse("start(""./run.sh"")")
+        Assert.True(WaitFor(Function() File.Exists("alone.txt")))
     End Sub
 
     ' Needs ALSA_CONFIG_PATH set to stubs/asound.conf: the device writes what is played to asound.raw.

@@ -11,9 +11,9 @@ namespace text2html
       {
         // A missing argument throws IndexOutOfRangeException, so running with no arguments also
         // lands in the handler and prints usage.
-        string MyMessage = File.ReadAllText(args[0]);
-        string MyMessage2 = MyMessage.Replace("\r\n", "\n").Replace("\n", "</br>");
-        File.WriteAllText(args[0] +".html", MyMessage2);
+        string text = File.ReadAllText(args[0]);
+        string html = text.Replace("\r\n", "\n").Replace("\n", "</br>");
+        File.WriteAllText(args[0] +".html", html);
       }
       catch(Exception) // global except handler
       {

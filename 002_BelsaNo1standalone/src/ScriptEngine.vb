@@ -126,13 +126,9 @@ Public Class ScriptEngine
     End Sub
 
     Shared Sub ParseFile(filename As String)
-        Try
-            Dim lines() As String = IO.File.ReadAllLines(filename)
-            For Each line As String In lines
-                Parse(line)
-            Next
-        Catch ex As Exception
-            Throw
-        End Try
+        Dim lines() As String = IO.File.ReadAllLines(filename)
+        For Each line As String In lines
+            Parse(line)
+        Next
     End Sub
 End Class
